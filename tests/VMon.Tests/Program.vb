@@ -1,0 +1,96 @@
+Imports System.Reflection
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Runs VMon as its Sub Main does, on a thread of its own, with the working directory set to a new
+''' folder (holding the given vmon.ini lines, if any), and answers its boxes as a person would.
+''' </summary>
+Friend Class Program
+    Implements IDisposable
+
+    Friend ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "vmon-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly main As New Thread(AddressOf VMon.frmVMon.Main)
+
+    Sub New(ParamArray ini As String())
+        Directory.CreateDirectory(Folder)
+        If ini.Length > 0 Then File.WriteAllLines(Path.Combine(Folder, "vmon.ini"), ini)
+        Environment.CurrentDirectory = Folder
+        main.Start()
+    End Sub
+
+    ''' <summary>A port on this machine where nothing listens.</summary>
+    Shared Function ClosedPort() As Integer
+        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        probe.Start()
+        ClosedPort = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
+        probe.Stop()
+    End Function
+
+    Shared Function WaitFor(Of T)(ByVal check As Func(Of T), Optional ByVal what As String = "VMon") As T
+        Dim deadline As Date = Date.Now.AddSeconds(30)
+        Do
+            Dim value As T = check()
+            If Not Equals(value, Nothing) AndAlso Not Equals(value, False) Then Return value
+            If Date.Now > deadline Then Throw New TimeoutException("waited in vain for " & what)
+            Thread.Sleep(50)
+        Loop
+    End Function
+
+    Shared Function Forms() As Form()
+        SyncLock Application.OpenForms
+            Return Application.OpenForms.Cast(Of Form)().ToArray()
+        End SyncLock
+    End Function
+
+    ''' <summary>The main window, once it is shown.</summary>
+    Function Window() As VMon.frmVMon
+        Return WaitFor(Function() Forms().OfType(Of VMon.frmVMon)().FirstOrDefault(Function(f) f.Visible), "the window")
+    End Function
+
+    Shared Sub OnUI(ByVal form As Form, ByVal action As Action)
+        form.Invoke(New MethodInvoker(Sub() action()))
+    End Sub
+
+    Shared Function Field(ByVal form As Object, ByVal name As String) As Object
+        Return form.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(form)
+    End Function
+
+    ''' <summary>
+    ''' Waits for the next message or input box, types the reply into an input box, presses OK and
+    ''' returns the box's text.
+    ''' </summary>
+    Function Answer(Optional ByVal reply As String = "") As String
+        Dim box As Form = WaitFor(Function() Forms().FirstOrDefault(Function(f) Not TypeOf f Is VMon.frmVMon AndAlso f.Visible), "a box")
+        Dim text As String = Nothing
+        OnUI(box, Sub()
+                      Dim message As FieldInfo = box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                      If message IsNot Nothing Then
+                          text = CStr(message.GetValue(box))
+                      Else
+                          text = box.Controls.OfType(Of Label)().First().Text
+                          box.Controls.OfType(Of TextBox)().First().Text = reply
+                      End If
+                      box.DialogResult = DialogResult.OK
+                  End Sub)
+        WaitFor(Function() Not box.Visible, "the box to close")
+        Return text
+    End Function
+
+    ''' <summary>True once VMon's Sub Main has returned.</summary>
+    Function Ended() As Boolean
+        Return main.Join(20000)
+    End Function
+
+    Sub Dispose() Implements IDisposable.Dispose
+        For Each form As Form In Forms()
+            Try
+                OnUI(form, Sub() form.Close())
+            Catch ex As Exception
+            End Try
+        Next
+        main.Join(5000)
+        Environment.CurrentDirectory = Path.GetTempPath()
+        Directory.Delete(Folder, True)
+    End Sub
+End Class
