@@ -166,8 +166,9 @@ Public Class frmVMon
                 End If
 
                 ' CPU load is polled only on the first pass and every Count passes after that,
-                ' which matches the 10-minute label on the form.
-                If i = 0 Or i = Count Then
+                ' which matches the 10-minute label on the form. A slider move that lowers Count
+                ' below the passes already counted polls at once.
+                If i = 0 Or i >= Count Then
                     ' Receive does not clear the tail of the buffer, so bytes left from a longer
                     ' earlier reply could match a marker unless the buffer is cleared before each
                     ' read.

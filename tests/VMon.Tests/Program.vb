@@ -27,6 +27,25 @@ Friend Class Program
         probe.Stop()
     End Function
 
+    ''' <summary>
+    ''' Starts the modem stand-in on a free port, answering from the given settings file, once
+    ''' it listens.
+    ''' </summary>
+    Shared Function StartModem(ByVal settings As String, ByRef port As Integer) As Process
+        port = ClosedPort()
+        Dim modem As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Modem.exe")
+        StartModem = Process.Start("mono", """" & modem & """ " & port & " """ & settings & """")
+        Dim listening As Integer = port
+        WaitFor(Function()
+                    Try
+                        Call New Net.Sockets.TcpClient("127.0.0.1", listening).Close()
+                        Return True
+                    Catch ex As Net.Sockets.SocketException
+                        Return False
+                    End Try
+                End Function, "the modem")
+    End Function
+
     Shared Function WaitFor(Of T)(ByVal check As Func(Of T), Optional ByVal what As String = "VMon") As T
         Dim deadline As Date = Date.Now.AddSeconds(30)
         Do

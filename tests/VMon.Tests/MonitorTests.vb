@@ -1,0 +1,50 @@
+Public Class MonitorTests
+    Implements IDisposable
+
+    Private ReadOnly modemSettings As String = Path.GetTempFileName()
+    Private modem As Process
+    Private port As Integer
+
+    Private Sub ModemReports(ByVal nat As String)
+        File.WriteAllLines(modemSettings, {"Version=2.3.1", "User=admin", "Pass=secret", "Cpu=7", "Nat=" & nat, "Rx=2048000", "Tx=1024000"})
+    End Sub
+
+    Sub New()
+        ModemReports("12")
+        modem = Program.StartModem(modemSettings, port)
+    End Sub
+
+    Sub Dispose() Implements IDisposable.Dispose
+        modem.Kill()
+        File.Delete(modemSettings)
+    End Sub
+
+    <Fact>
+    Sub MonitorShowsWhatTheModemReports()
+        Using vmon As New Program("[Setting]", "IP=127.0.0.1", "Port=" & port, "User=admin", "Pass=secret", "Rate=2000")
+            Dim window As VMon.frmVMon = vmon.Window()
+            Program.WaitFor(Function() window.lblSend.Text <> "", "the first pass")
+            Assert.Equal("2.3.1 ", window.lblVersion.Text)
+            Assert.Equal(" 7%", window.lblUtil.Text)
+            Assert.Equal("  12", window.lblNat.Text)
+            Assert.Equal("2000.000", window.lblReceive.Text)
+            Assert.Equal("1000.000", window.lblSend.Text)
+            Assert.Equal("VMon" & vbCr & "Util:7%" & vbCr & "NAT:12" & vbCr & "接收:2000.000KB" & vbCr & "发送:1000.000KB",
+                         Program.WaitFor(Function() If(window.NotifyIcon1.Text.StartsWith("VMon" & vbCr), window.NotifyIcon1.Text, Nothing)))
+            ModemReports("30")
+            Program.WaitFor(Function() window.lblNat.Text = "  30", "the next pass")
+        End Using
+    End Sub
+
+    <Fact>
+    Sub WrongPasswordShowsLoginFailed()
+        Using vmon As New Program("[Setting]", "IP=127.0.0.1", "Port=" & port, "User=admin", "Pass=wrong", "Rate=2000")
+            Dim window As VMon.frmVMon = vmon.Window()
+            Assert.Equal("登陆失败！程序将会退出。", vmon.Answer())
+            ' The monitor thread sleeps a second before it goes on with the closed socket; closing
+            ' the window stops it first.
+            Program.OnUI(window, Sub() window.Close())
+        End Using
+    End Sub
+
+End Class
