@@ -244,6 +244,9 @@ Public Class frmVMon
 #Region "窗体加载"
 
     Private Sub frmVMon_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' Mono raises Load again whenever the handle is re-created, as a ShowInTaskbar change does;
+        ' the settings are read and Thread1 started only the first time.
+        If Thread1.ThreadState <> ThreadState.Unstarted Then Return
         Dim para As String
         Dim IP As String
         Dim checkIP As Boolean = False

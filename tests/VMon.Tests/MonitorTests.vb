@@ -37,6 +37,18 @@ Public Class MonitorTests
     End Sub
 
     <Fact>
+    Sub ClosingStopsMonitoringAndEnds()
+        Using vmon As New Program("[Setting]", "IP=127.0.0.1", "Port=" & port, "User=admin", "Pass=secret", "Rate=2000")
+            Dim window As VMon.frmVMon = vmon.Window()
+            Program.WaitFor(Function() window.lblSend.Text <> "", "the first pass")
+            Dim monitor As Thread = CType(Program.Field(window, "Thread1"), Thread)
+            Program.OnUI(window, Sub() window.Close())
+            Assert.True(vmon.Ended())
+            Assert.True(monitor.Join(5000))
+        End Using
+    End Sub
+
+    <Fact>
     Sub WrongPasswordShowsLoginFailed()
         Using vmon As New Program("[Setting]", "IP=127.0.0.1", "Port=" & port, "User=admin", "Pass=wrong", "Rate=2000")
             Dim window As VMon.frmVMon = vmon.Window()

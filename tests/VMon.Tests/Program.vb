@@ -11,6 +11,7 @@ Friend Class Program
 
     Friend ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "vmon-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly main As New Thread(AddressOf VMon.frmVMon.Main)
+    Private ReadOnly earlier As Form() = Forms()
 
     Sub New(ParamArray ini As String())
         Directory.CreateDirectory(Folder)
@@ -46,6 +47,12 @@ Friend Class Program
                 End Function, "the modem")
     End Function
 
+    ''' <summary>Writes an executable shell script.</summary>
+    Shared Sub Script(ByVal file As String, ByVal body As String)
+        IO.File.WriteAllText(file, "#!/bin/sh" & vbLf & body & vbLf)
+        Process.Start("chmod", "+x """ & file & """").WaitForExit()
+    End Sub
+
     Shared Function WaitFor(Of T)(ByVal check As Func(Of T), Optional ByVal what As String = "VMon") As T
         Dim deadline As Date = Date.Now.AddSeconds(30)
         Do
@@ -64,11 +71,22 @@ Friend Class Program
 
     ''' <summary>The main window, once it is shown.</summary>
     Function Window() As VMon.frmVMon
-        Return WaitFor(Function() Forms().OfType(Of VMon.frmVMon)().FirstOrDefault(Function(f) f.Visible), "the window")
+        Return WaitFor(Function() Forms().OfType(Of VMon.frmVMon)().FirstOrDefault(Function(f) f.Visible AndAlso Not earlier.Contains(f)), "the window")
     End Function
 
     Shared Sub OnUI(ByVal form As Form, ByVal action As Action)
+        WaitFor(Function() form.IsHandleCreated, "a window handle")
         form.Invoke(New MethodInvoker(Sub() action()))
+    End Sub
+
+    ''' <summary>
+    ''' Raises on the window's thread the event that a person's click or move raises, without
+    ''' waiting for its handler, which may open a box.
+    ''' </summary>
+    Shared Sub Raise(ByVal window As Form, ByVal target As Object, ByVal onEvent As String, ByVal e As EventArgs)
+        Dim handler As MethodInfo = target.GetType().GetMethod(onEvent, BindingFlags.NonPublic Or BindingFlags.Instance)
+        WaitFor(Function() window.IsHandleCreated, "a window handle")
+        window.BeginInvoke(New MethodInvoker(Sub() handler.Invoke(target, {e})))
     End Sub
 
     Shared Function Field(ByVal form As Object, ByVal name As String) As Object
@@ -102,7 +120,7 @@ Friend Class Program
     End Function
 
     Sub Dispose() Implements IDisposable.Dispose
-        For Each form As Form In Forms()
+        For Each form As Form In Forms().Reverse()
             Try
                 OnUI(form, Sub() form.Close())
             Catch ex As Exception
