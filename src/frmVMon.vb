@@ -43,8 +43,10 @@ Public Class frmVMon
 
     Private Sub MenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem2.Click
         Me.WindowState = FormWindowState.Minimized
-        Me.Hide()
+        ' ShowInTaskbar before Hide: under Mono its change re-creates the handle, which shows the
+        ' window again.
         Me.ShowInTaskbar = False
+        Me.Hide()
     End Sub
 
     Private Sub MenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem3.Click
@@ -480,10 +482,11 @@ Public Class frmVMon
         hideMe()
     End Sub
     Private Sub hideMe()
-        ' Minimizing the window hides it to the tray and removes it from the taskbar.
+        ' Minimizing the window hides it to the tray and removes it from the taskbar (in this order,
+        ' as in MenuItem2_Click).
         If Not Me.Visible Or Not Me.WindowState = FormWindowState.Normal Then
-            Me.Hide()
             Me.ShowInTaskbar = False
+            Me.Hide()
         End If
     End Sub
 

@@ -74,6 +74,22 @@ Friend Class Program
         Return WaitFor(Function() Forms().OfType(Of VMon.frmVMon)().FirstOrDefault(Function(f) f.Visible AndAlso Not earlier.Contains(f)), "the window")
     End Function
 
+    ''' <summary>
+    ''' Whether the window is on the screen, as a person sees it once it has settled: a free corner
+    ''' of its client area shows its background colour. (Mono's Visible can say otherwise.)
+    ''' </summary>
+    Shared Function Shown(ByVal window As Form) As Boolean
+        Thread.Sleep(500)
+        Dim corner As Point
+        OnUI(window, Sub() corner = window.PointToScreen(New Point(265, 5)))
+        Using screen As New Bitmap(1, 1)
+            Using copy As Graphics = Graphics.FromImage(screen)
+                copy.CopyFromScreen(corner, Point.Empty, New Size(1, 1))
+            End Using
+            Return screen.GetPixel(0, 0).ToArgb() = window.BackColor.ToArgb()
+        End Using
+    End Function
+
     Shared Sub OnUI(ByVal form As Form, ByVal action As Action)
         WaitFor(Function() form.IsHandleCreated, "a window handle")
         form.Invoke(New MethodInvoker(Sub() action()))
