@@ -138,7 +138,7 @@ Friend Class Program
     Sub Dispose() Implements IDisposable.Dispose
         For Each form As Form In Forms().Reverse()
             Try
-                OnUI(form, Sub() form.Close())
+                form.Invoke(New MethodInvoker(AddressOf form.Close))
             Catch ex As Exception
             End Try
         Next

@@ -39,6 +39,19 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
+    Sub BadLinesShowTheirMessages()
+        ' A rate out of range falls back to 2 seconds; a bad IP line ends the program.
+        Using vmon As New Program("[Setting]", "IP=127.0.0.1", "Port=" & Program.ClosedPort(), "User=admin", "Pass=secret", "Rate=999")
+            Assert.Equal("错误的延迟数值，将以默认值启动（2秒）。", vmon.Answer())
+            Assert.Equal("2秒", vmon.Window().lblRate.Text)
+        End Using
+        Using vmon As New Program("[Setting]", "IP=abc", "Port=23", "User=admin", "Pass=secret", "Rate=2000")
+            Assert.Equal("配置文件出错，程序将会退出。", vmon.Answer())
+            Assert.True(vmon.Ended())
+        End Using
+    End Sub
+
+    <Fact>
     Sub ModifySettingsRewritesThemAndRestarts()
         Dim saved As String() = {"[Setting]", "IP=127.0.0.1", "Port=" & Program.ClosedPort(), "User=admin", "Pass=secret", "Rate=5000"}
         Using vmon As New Program(saved)
