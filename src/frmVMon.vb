@@ -482,8 +482,8 @@ Public Class frmVMon
         hideMe()
     End Sub
     Private Sub hideMe()
-        ' Minimizing the window hides it to the tray and removes it from the taskbar (in this order,
-        ' as in MenuItem2_Click).
+        ' Minimizing the window hides it to the tray and removes it from the taskbar, ShowInTaskbar
+        ' first for Mono, as in MenuItem2_Click.
         If Not Me.Visible Or Not Me.WindowState = FormWindowState.Normal Then
             Me.ShowInTaskbar = False
             Me.Hide()
