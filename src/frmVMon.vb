@@ -132,10 +132,15 @@ Public Class frmVMon
                     End If
 
                     j = Encoding.ASCII.GetString(info, 0, 1024).IndexOf("Release") + 8
-                    lblVersion.Text = Encoding.ASCII.GetString(info, 0, 1024).Substring(j, Encoding.ASCII.GetString(info, 0, 1024).IndexOf("Copyright") - j)
-                    If lblVersion.Text.Trim.Equals("") Then
-                        lblVersion.Text = "未知版本"
-                    End If
+                    ' The window's controls are set on the window's own thread. Under Mono a label's
+                    ' new text lays out the whole window, which from this thread raced with painting
+                    ' and ended the program.
+                    Me.Invoke(New MethodInvoker(Sub()
+                        lblVersion.Text = Encoding.ASCII.GetString(info, 0, 1024).Substring(j, Encoding.ASCII.GetString(info, 0, 1024).IndexOf("Copyright") - j)
+                        If lblVersion.Text.Trim.Equals("") Then
+                            lblVersion.Text = "未知版本"
+                        End If
+                    End Sub))
                     ' A test of > 0 means a marker found at index 0 does not count.
                     If Encoding.ASCII.GetString(info, 0, 1024).IndexOf("login:") > 0 Then
                         Socket.Send(Encoding.ASCII.GetBytes(user + vbCrLf))
@@ -178,13 +183,15 @@ Public Class frmVMon
                     Socket.Send(Encoding.ASCII.GetBytes("get rmon idletime numentries 1" & vbCrLf))
                     Sleep(1000)
                     Socket.Receive(info, info.Length, SocketFlags.None)
-                    If Encoding.ASCII.GetString(info, 0, 1024).IndexOf("600") > 0 Then
-                        ' Takes the 2 characters starting 18 past "600" and trims a trailing LF,
-                        ' so a reply of "7" plus LF shows as "7%".
-                        lblUtil.Text = Encoding.ASCII.GetString(info, 0, 1024).Substring(Encoding.ASCII.GetString(info, 0, 1024).IndexOf("600") + 18, 2).Trim(vbLf) + "%"
-                    Else
-                        lblUtil.Text = "未知"
-                    End If
+                    Me.Invoke(New MethodInvoker(Sub()
+                        If Encoding.ASCII.GetString(info, 0, 1024).IndexOf("600") > 0 Then
+                            ' Takes the 2 characters starting 18 past "600" and trims a trailing LF,
+                            ' so a reply of "7" plus LF shows as "7%".
+                            lblUtil.Text = Encoding.ASCII.GetString(info, 0, 1024).Substring(Encoding.ASCII.GetString(info, 0, 1024).IndexOf("600") + 18, 2).Trim(vbLf) + "%"
+                        Else
+                            lblUtil.Text = "未知"
+                        End If
+                    End Sub))
 
                     i = 0
                 End If
@@ -194,38 +201,42 @@ Public Class frmVMon
                 Socket.Send(Encoding.ASCII.GetBytes("get nat status" & vbCrLf))
                 Sleep(1000)
                 Socket.Receive(info, info.Length, SocketFlags.None)
-                If Encoding.ASCII.GetString(info, 0, 1024).IndexOf("Translations :") > 0 Then
-                    ' "Translations :" is 14 characters, so +15 skips one more character before
-                    ' the 4-character count.
-                    lblNat.Text = Encoding.ASCII.GetString(info, 0, 1024).Substring(Encoding.ASCII.GetString(info, 0, 1024).IndexOf("Translations :") + 15, 4)
-                Else
-                    lblNat.Text = "超时"
-                End If
+                Me.Invoke(New MethodInvoker(Sub()
+                    If Encoding.ASCII.GetString(info, 0, 1024).IndexOf("Translations :") > 0 Then
+                        ' "Translations :" is 14 characters, so +15 skips one more character before
+                        ' the 4-character count.
+                        lblNat.Text = Encoding.ASCII.GetString(info, 0, 1024).Substring(Encoding.ASCII.GetString(info, 0, 1024).IndexOf("Translations :") + 15, 4)
+                    Else
+                        lblNat.Text = "超时"
+                    End If
+                End Sub))
 
 
                 Array.Clear(info, 0, 1024)
                 Socket.Send(Encoding.ASCII.GetBytes("get atm stats" & vbCrLf))
                 Sleep(1000)
                 Socket.Receive(info, info.Length, SocketFlags.None)
-                If Encoding.ASCII.GetString(info, 0, 1024).IndexOf("Rx Bytes") > 0 Then
-                    ' Takes the 12 characters starting 28 past "Rx Bytes" and divides by 1024 for
-                    ' KB. For example, 2048000 shows as 2000.000.
-                    receivePack = Convert.ToDouble(Encoding.ASCII.GetString(info, 0, 1024).Substring(Encoding.ASCII.GetString(info, 0, 1024).IndexOf("Rx Bytes") + 28, 12)) / 1024
-                    lblReceive.Text = receivePack.ToString("f3")
-                Else
-                    lblReceive.Text = "超时"
-                End If
-                If Encoding.ASCII.GetString(info, 0, 1024).IndexOf("Tx Bytes") > 0 Then
-                    sendPack = Convert.ToDouble(Encoding.ASCII.GetString(info, 0, 1024).Substring(Encoding.ASCII.GetString(info, 0, 1024).IndexOf("Tx Bytes") + 24, 12)) / 1024
-                    lblSend.Text = sendPack.ToString("f3")
-                Else
-                    lblSend.Text = "超时"
-                End If
+                Me.Invoke(New MethodInvoker(Sub()
+                    If Encoding.ASCII.GetString(info, 0, 1024).IndexOf("Rx Bytes") > 0 Then
+                        ' Takes the 12 characters starting 28 past "Rx Bytes" and divides by 1024 for
+                        ' KB. For example, 2048000 shows as 2000.000.
+                        receivePack = Convert.ToDouble(Encoding.ASCII.GetString(info, 0, 1024).Substring(Encoding.ASCII.GetString(info, 0, 1024).IndexOf("Rx Bytes") + 28, 12)) / 1024
+                        lblReceive.Text = receivePack.ToString("f3")
+                    Else
+                        lblReceive.Text = "超时"
+                    End If
+                    If Encoding.ASCII.GetString(info, 0, 1024).IndexOf("Tx Bytes") > 0 Then
+                        sendPack = Convert.ToDouble(Encoding.ASCII.GetString(info, 0, 1024).Substring(Encoding.ASCII.GetString(info, 0, 1024).IndexOf("Tx Bytes") + 24, 12)) / 1024
+                        lblSend.Text = sendPack.ToString("f3")
+                    Else
+                        lblSend.Text = "超时"
+                    End If
 
-                ' NotifyIcon.Text is limited to 63 characters and longer text throws. Chr(13)
-                ' separates the lines. Convert.ToInt64 needs lblNat to hold a number at this
-                ' point.
-                NotifyIcon1.Text = "VMon" + Chr(13) + "Util:" + lblUtil.Text.Trim(" ").Trim(vbLf) + Chr(13) + "NAT:" + Convert.ToInt64(lblNat.Text).ToString() + Chr(13) + "接收:" + lblReceive.Text + "KB" + Chr(13) + "发送:" + lblSend.Text + "KB"
+                    ' NotifyIcon.Text is limited to 63 characters and longer text throws. Chr(13)
+                    ' separates the lines. Convert.ToInt64 needs lblNat to hold a number at this
+                    ' point.
+                    NotifyIcon1.Text = "VMon" + Chr(13) + "Util:" + lblUtil.Text.Trim(" ").Trim(vbLf) + Chr(13) + "NAT:" + Convert.ToInt64(lblNat.Text).ToString() + Chr(13) + "接收:" + lblReceive.Text + "KB" + Chr(13) + "发送:" + lblSend.Text + "KB"
+                End Sub))
 
 
                 i += 1

@@ -31,8 +31,12 @@ Public Class MonitorTests
             Assert.Equal("1000.000", window.lblSend.Text)
             Assert.Equal("VMon" & vbCr & "Util:7%" & vbCr & "NAT:12" & vbCr & "接收:2000.000KB" & vbCr & "发送:1000.000KB",
                          Program.WaitFor(Function() If(window.NotifyIcon1.Text.StartsWith("VMon" & vbCr), window.NotifyIcon1.Text, Nothing)))
+            ' Each new value is set on the window's own thread.
+            Dim offThread As Boolean = False
+            AddHandler window.lblNat.TextChanged, Sub() offThread = offThread Or window.InvokeRequired
             ModemReports("30")
             Program.WaitFor(Function() window.lblNat.Text = "  30", "the next pass")
+            Assert.False(offThread)
         End Using
     End Sub
 
