@@ -12,6 +12,7 @@ Friend Class Program
     Friend ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "vmon-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly main As New Thread(AddressOf VMon.frmVMon.Main)
     Private ReadOnly earlier As Form() = Forms()
+    Private ReadOnly windows As New HashSet(Of VMon.frmVMon)
 
     Sub New(ParamArray ini As String())
         Directory.CreateDirectory(Folder)
@@ -71,7 +72,9 @@ Friend Class Program
 
     ''' <summary>The main window, once it is shown.</summary>
     Function Window() As VMon.frmVMon
-        Return WaitFor(Function() Forms().OfType(Of VMon.frmVMon)().FirstOrDefault(Function(f) f.Visible AndAlso Not earlier.Contains(f)), "the window")
+        Dim found As VMon.frmVMon = WaitFor(Function() Forms().OfType(Of VMon.frmVMon)().FirstOrDefault(Function(f) f.Visible AndAlso Not earlier.Contains(f)), "the window")
+        windows.Add(found)
+        Return found
     End Function
 
     ''' <summary>
@@ -136,14 +139,26 @@ Friend Class Program
     End Function
 
     Sub Dispose() Implements IDisposable.Dispose
+        windows.UnionWith(Forms().Except(earlier).OfType(Of VMon.frmVMon)())
+        CloseAll()
+        main.Join(5000)
+        ' A monitor thread may show its box after the window has closed; the next run must not
+        ' see it.
+        For Each window As VMon.frmVMon In windows
+            Dim monitor As Thread = CType(Field(window, "Thread1"), Thread)
+            If monitor.IsAlive Then monitor.Join(5000)
+        Next
+        CloseAll()
+        Environment.CurrentDirectory = Path.GetTempPath()
+        Directory.Delete(Folder, True)
+    End Sub
+
+    Private Shared Sub CloseAll()
         For Each form As Form In Forms().Reverse()
             Try
                 form.Invoke(New MethodInvoker(AddressOf form.Close))
             Catch ex As Exception
             End Try
         Next
-        main.Join(5000)
-        Environment.CurrentDirectory = Path.GetTempPath()
-        Directory.Delete(Folder, True)
     End Sub
 End Class
