@@ -136,7 +136,11 @@ Public Class frmVMon
                     ' new text lays out the whole window, which from this thread raced with painting
                     ' and ended the program.
                     Me.Invoke(New MethodInvoker(Sub()
-                        lblVersion.Text = Encoding.ASCII.GetString(info, 0, 1024).Substring(j, Encoding.ASCII.GetString(info, 0, 1024).IndexOf("Copyright") - j)
+                        ' A banner without "Release", or without "Copyright" after it, leaves the label
+                        ' empty, which shows as an unknown version.
+                        If j >= 8 And Encoding.ASCII.GetString(info, 0, 1024).IndexOf("Copyright") >= j Then
+                            lblVersion.Text = Encoding.ASCII.GetString(info, 0, 1024).Substring(j, Encoding.ASCII.GetString(info, 0, 1024).IndexOf("Copyright") - j)
+                        End If
                         If lblVersion.Text.Trim.Equals("") Then
                             lblVersion.Text = "未知版本"
                         End If
@@ -233,9 +237,9 @@ Public Class frmVMon
                     End If
 
                     ' NotifyIcon.Text is limited to 63 characters and longer text throws. Chr(13)
-                    ' separates the lines. Convert.ToInt64 needs lblNat to hold a number at this
-                    ' point.
-                    NotifyIcon1.Text = "VMon" + Chr(13) + "Util:" + lblUtil.Text.Trim(" ").Trim(vbLf) + Chr(13) + "NAT:" + Convert.ToInt64(lblNat.Text).ToString() + Chr(13) + "接收:" + lblReceive.Text + "KB" + Chr(13) + "发送:" + lblSend.Text + "KB"
+                    ' separates the lines. A NAT count shows without its padding, and the timeout text
+                    ' as it is.
+                    NotifyIcon1.Text = "VMon" + Chr(13) + "Util:" + lblUtil.Text.Trim(" ").Trim(vbLf) + Chr(13) + "NAT:" + If(IsNumeric(lblNat.Text), Convert.ToInt64(lblNat.Text).ToString(), lblNat.Text) + Chr(13) + "接收:" + lblReceive.Text + "KB" + Chr(13) + "发送:" + lblSend.Text + "KB"
                 End Sub))
 
 

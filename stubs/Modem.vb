@@ -2,7 +2,9 @@
 ' at the port given first on its command line and answers, over a plain telnet-like line protocol,
 ' the banner, login and the three commands that VMon's readInfo sends. Its values come from the
 ' settings file given second (Version, User, Pass, Cpu, Nat, Rx, Tx as Key=Value lines), read again
-' for each answer. It prints each line it receives.
+' for each answer. An empty Version leaves the release line out of the banner, and an empty Nat
+' answers "get nat status" as an unknown command, as a modem without NAT does. It prints each line
+' it receives.
 Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets
@@ -51,7 +53,8 @@ Module Modem
         Dim reader As New StreamReader(stream)
         Dim writer As New StreamWriter(stream)
         writer.AutoFlush = True
-        writer.Write(vbCrLf & "VIKING ADSL Router" & vbCrLf & "Software Release " & Setting("Version") & " Copyright (c) modem stand-in" & vbCrLf & vbCrLf & "login: ")
+        Dim release As String = If(Setting("Version") = "", "", "Software Release " & Setting("Version") & " Copyright (c) modem stand-in" & vbCrLf)
+        writer.Write(vbCrLf & "VIKING ADSL Router" & vbCrLf & release & vbCrLf & "login: ")
         Dim user As String = reader.ReadLine()
         Console.WriteLine("user: " & user)
         writer.Write(vbCrLf & "password: ")
@@ -69,7 +72,11 @@ Module Modem
                 Case "get rmon idletime numentries 1"
                     writer.Write(vbCrLf & "600 seconds, cpu: " & Setting("Cpu").PadLeft(2) & vbLf)
                 Case "get nat status"
-                    writer.Write(vbCrLf & "Translations : " & Setting("Nat").PadLeft(4) & vbCrLf)
+                    If Setting("Nat") = "" Then
+                        writer.Write(vbCrLf & "unknown command" & vbCrLf)
+                    Else
+                        writer.Write(vbCrLf & "Translations : " & Setting("Nat").PadLeft(4) & vbCrLf)
+                    End If
                 Case "get atm stats"
                     writer.Write(vbCrLf & "Rx Bytes" & Space(18) & ": " & Setting("Rx").PadLeft(12) & vbCrLf & _
                         "Tx Bytes" & Space(14) & ": " & Setting("Tx").PadLeft(12) & vbCrLf)

@@ -5,8 +5,8 @@ Public Class MonitorTests
     Private modem As Process
     Private port As Integer
 
-    Private Sub ModemReports(ByVal nat As String)
-        File.WriteAllLines(modemSettings, {"Version=2.3.1", "User=admin", "Pass=secret", "Cpu=7", "Nat=" & nat, "Rx=2048000", "Tx=1024000"})
+    Private Sub ModemReports(ByVal nat As String, Optional ByVal version As String = "2.3.1")
+        File.WriteAllLines(modemSettings, {"Version=" & version, "User=admin", "Pass=secret", "Cpu=7", "Nat=" & nat, "Rx=2048000", "Tx=1024000"})
     End Sub
 
     Sub New()
@@ -37,6 +37,16 @@ Public Class MonitorTests
             ModemReports("30")
             Program.WaitFor(Function() window.lblNat.Text = "  30", "the next pass")
             Assert.False(offThread)
+            ' A NAT reply without its count shows the timeout text, in the tooltip too.
+            ModemReports("")
+            Program.WaitFor(Function() window.NotifyIcon1.Text.Contains("NAT:超时"), "a pass without NAT")
+        End Using
+        ' A banner without its release line shows an unknown version, and monitoring goes on.
+        ModemReports("12", "")
+        Using vmon As New Program("[Setting]", "IP=127.0.0.1", "Port=" & port, "User=admin", "Pass=secret", "Rate=2000")
+            Dim window As VMon.frmVMon = vmon.Window()
+            Program.WaitFor(Function() window.lblSend.Text <> "", "the first pass")
+            Assert.Equal("未知版本", window.lblVersion.Text)
         End Using
     End Sub
 
