@@ -460,7 +460,7 @@ Public Class frmVMon
 #Region "关闭事件"
 
     Private Sub frmVMon_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        If txtIP <> "" And Port.Equals(CObj(Nothing)) And user <> "" And pass <> "" Then
+        If txtIP <> "" And Port <> 0 And user <> "" And pass <> "" Then
             writeIni()
         End If
     End Sub
@@ -586,6 +586,7 @@ Public Class frmVMon
     Protected Overrides Sub OnClosing(ByVal e As System.ComponentModel.CancelEventArgs)
         Me.NotifyIcon1.Dispose()
         Thread1.Abort()
+        MyBase.OnClosing(e)
     End Sub
 
     Private Sub picExpand_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles picExpand.MouseEnter

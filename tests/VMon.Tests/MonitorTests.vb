@@ -56,9 +56,13 @@ Public Class MonitorTests
             Dim window As VMon.frmVMon = vmon.Window()
             Program.WaitFor(Function() window.lblSend.Text <> "", "the first pass")
             Dim monitor As Thread = CType(Program.Field(window, "Thread1"), Thread)
+            Program.OnUI(window, Sub() window.tckReflash.Value = 10)
+            Program.Raise(window, window.tckReflash, "OnScroll", EventArgs.Empty)
             Program.OnUI(window, Sub() window.Close())
             Assert.True(vmon.Ended())
             Assert.True(monitor.Join(5000))
+            ' The settings are saved on close, with the new interval.
+            Assert.Equal("Rate=10000", File.ReadAllLines(Path.Combine(vmon.Folder, "vmon.ini")).Last())
         End Using
     End Sub
 
