@@ -364,6 +364,9 @@ Public Class frmVMon
             MsgBox("欢迎使用VMon监控程序，这次是你第一次启动，请输入你Modem的信息！", 64, "VMon监控程序")
             If inputDetail() Then
                 writeIni()
+            Else
+                ' Without settings there is nothing to monitor; 修改设置 asks for them again.
+                Thread1.Abort()
             End If
         Catch ex As IOException
             MsgBox("配置文件已被其它软件打开，请关闭其他程序再试！", 48, "错误")

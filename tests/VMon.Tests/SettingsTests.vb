@@ -3,14 +3,12 @@ Public Class SettingsTests
     <Fact>
     Sub FirstRunAsksForTheSettingsAndWritesThem()
         Dim port As Integer = Program.ClosedPort()
-        ' An empty entry shows its message and writes nothing; monitoring starts all the same.
+        ' An empty entry shows its message, writes nothing and starts no monitoring.
         Using vmon As New Program()
             Assert.Equal("欢迎使用VMon监控程序，这次是你第一次启动，请输入你Modem的信息！", vmon.Answer())
-            vmon.Answer("127.0.0.1")
-            vmon.Answer(port.ToString())
-            Assert.Equal("请输入Modem登陆用户名", vmon.Answer(""))
-            Assert.Equal("Modem登陆用户名未输入，请重新设置。", vmon.Answer())
-            Assert.Equal("Modem没有响应，请点击修改设置，修改设置再重试。", vmon.Answer())
+            Assert.Equal("请输入Modem IP", vmon.Answer(""))
+            Assert.Equal("IP地址未输入，请重新设置。", vmon.Answer())
+            Assert.True(CType(Program.Field(vmon.Window(), "Thread1"), Thread).ThreadState.HasFlag(Threading.ThreadState.Aborted))
             Assert.False(File.Exists(Path.Combine(vmon.Folder, "vmon.ini")))
         End Using
         Using vmon As New Program()
