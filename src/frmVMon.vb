@@ -267,9 +267,10 @@ Public Class frmVMon
         Dim para As String
         Dim IP As String
         Dim checkIP As Boolean = False
+        Dim iniFile As StreamReader = Nothing
         Try
             ' The path is relative, so the file is looked up in the current working directory.
-            Dim iniFile As StreamReader = File.OpenText("vmon.ini")
+            iniFile = File.OpenText("vmon.ini")
             ' Lines are read by position: "[Setting]", IP, Port, User, Pass, Rate. This is the
             ' order writeIni writes them in.
             para = iniFile.ReadLine()
@@ -354,11 +355,11 @@ Public Class frmVMon
                 Rate = 2000
             End If
             ' Rate / 1000 is a Double and Convert.ToInt32 rounds half to even, so 2500 becomes 2.
-            ' The value must be within the trackbar's 2 to 60 range, otherwise setting it throws
-            ' and the general handler below exits.
-            tckReflash.Value = Convert.ToInt32(Rate / 1000)
+            ' A rate beyond the trackbar's 2 to 60 range shows at its nearest end.
+            tckReflash.Value = Math.Min(Math.Max(Convert.ToInt32(Rate / 1000), tckReflash.Minimum), tckReflash.Maximum)
             lblRate.Text = tckReflash.Value.ToString() + "秒"
-            iniFile.Close()
+            ' Count follows Rate, as in tckReflash_Scroll.
+            Count = Convert.ToInt32(600000 / (Rate + 2000))
 
         Catch ex As FileNotFoundException
             MsgBox("欢迎使用VMon监控程序，这次是你第一次启动，请输入你Modem的信息！", 64, "VMon监控程序")
@@ -376,6 +377,8 @@ Public Class frmVMon
             MsgBox("配置文件出错，请删除配置文件再启动，程序将会退出。", 48, "错误")
             Thread1.Abort()
             Application.Exit()
+        Finally
+            If iniFile IsNot Nothing Then iniFile.Close()
         End Try
 
 
