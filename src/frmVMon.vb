@@ -31,7 +31,7 @@ Public Class frmVMon
     ''' second time.
     ''' </summary>
     Private Thread1 As New System.Threading.Thread(AddressOf Me.readInfo)
-    Public Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Long)
+    Public Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
 
 #End Region
 

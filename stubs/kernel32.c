@@ -3,7 +3,7 @@
    The build compiles this file into it. Sleep sleeps the given milliseconds. */
 #include <time.h>
 
-void Sleep(long long milliseconds)
+void Sleep(unsigned int milliseconds)
 {
     struct timespec wait = { milliseconds / 1000, (milliseconds % 1000) * 1000000L };
     nanosleep(&wait, 0);
