@@ -14,6 +14,11 @@ Public Class MonitorTests
         modem = Program.StartModem(modemSettings, port)
     End Sub
 
+    ' Each run points VMon at the modem stand-in.
+    Private Function Run(Optional ByVal pass As String = "secret") As Program
+        Return New Program("[Setting]", "IP=127.0.0.1", "Port=" & port, "User=admin", "Pass=" & pass, "Rate=2000")
+    End Function
+
     Sub Dispose() Implements IDisposable.Dispose
         modem.Kill()
         File.Delete(modemSettings)
@@ -21,7 +26,7 @@ Public Class MonitorTests
 
     <Fact>
     Sub MonitorShowsWhatTheModemReports()
-        Using vmon As New Program("[Setting]", "IP=127.0.0.1", "Port=" & port, "User=admin", "Pass=secret", "Rate=2000")
+        Using vmon As Program = Run()
             Dim window As VMon.frmVMon = vmon.Window()
             Program.WaitFor(Function() window.lblSend.Text <> "", "the first pass")
             Assert.Equal("2.3.1 ", window.lblVersion.Text)
@@ -43,7 +48,7 @@ Public Class MonitorTests
         End Using
         ' A banner without its release line shows an unknown version, and monitoring goes on.
         ModemReports("12", "")
-        Using vmon As New Program("[Setting]", "IP=127.0.0.1", "Port=" & port, "User=admin", "Pass=secret", "Rate=2000")
+        Using vmon As Program = Run()
             Dim window As VMon.frmVMon = vmon.Window()
             Program.WaitFor(Function() window.lblSend.Text <> "", "the first pass")
             Assert.Equal("未知版本", window.lblVersion.Text)
@@ -52,7 +57,7 @@ Public Class MonitorTests
 
     <Fact>
     Sub ClosingStopsMonitoringAndEnds()
-        Using vmon As New Program("[Setting]", "IP=127.0.0.1", "Port=" & port, "User=admin", "Pass=secret", "Rate=2000")
+        Using vmon As Program = Run()
             Dim window As VMon.frmVMon = vmon.Window()
             Program.WaitFor(Function() window.lblSend.Text <> "", "the first pass")
             Dim monitor As Thread = CType(Program.Field(window, "Thread1"), Thread)
@@ -68,7 +73,7 @@ Public Class MonitorTests
 
     <Fact>
     Sub WrongPasswordShowsLoginFailed()
-        Using vmon As New Program("[Setting]", "IP=127.0.0.1", "Port=" & port, "User=admin", "Pass=wrong", "Rate=2000")
+        Using vmon As Program = Run("wrong")
             Dim window As VMon.frmVMon = vmon.Window()
             Assert.Equal("登陆失败！程序将会退出。", vmon.Answer())
             ' The monitor thread sleeps a second before it goes on with the closed socket; closing
