@@ -93,9 +93,19 @@ Friend Class Program
         End Using
     End Function
 
+    ''' <summary>
+    ''' Runs the action on the form's thread; fails, rather than hangs, when that thread no longer
+    ''' runs it.
+    ''' </summary>
     Shared Sub OnUI(ByVal form As Form, ByVal action As Action)
         WaitFor(Function() form.IsHandleCreated, "a window handle")
-        form.Invoke(New MethodInvoker(Sub() action()))
+        If Not form.InvokeRequired Then
+            action()
+            Return
+        End If
+        Dim done As IAsyncResult = form.BeginInvoke(New MethodInvoker(Sub() action()))
+        If Not done.AsyncWaitHandle.WaitOne(30000) Then Throw New TimeoutException("waited in vain for a window's thread")
+        form.EndInvoke(done)
     End Sub
 
     ''' <summary>
@@ -119,16 +129,20 @@ Friend Class Program
     Function Answer(Optional ByVal reply As String = "") As String
         Dim box As Form = WaitFor(Function() Forms().FirstOrDefault(Function(f) Not TypeOf f Is VMon.frmVMon AndAlso f.Visible), "a box")
         Dim text As String = Nothing
-        OnUI(box, Sub()
-                      Dim message As FieldInfo = box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                      If message IsNot Nothing Then
-                          text = CStr(message.GetValue(box))
-                      Else
-                          text = box.Controls.OfType(Of Label)().First().Text
-                          box.Controls.OfType(Of TextBox)().First().Text = reply
-                      End If
-                      box.DialogResult = DialogResult.OK
-                  End Sub)
+        Dim press As Action = Sub() OnUI(box, Sub()
+                                                  Dim message As FieldInfo = box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                                                  If message IsNot Nothing Then
+                                                      text = CStr(message.GetValue(box))
+                                                  Else
+                                                      text = box.Controls.OfType(Of Label)().First().Text
+                                                      box.Controls.OfType(Of TextBox)().First().Text = reply
+                                                  End If
+                                                  box.DialogResult = DialogResult.OK
+                                              End Sub)
+        ' Mono's closing box enables again, from its own thread, the window that it disabled; the
+        ' window's thread waits meanwhile, so that it does not paint the window at the same time.
+        Dim window As Form = Forms().OfType(Of VMon.frmVMon)().FirstOrDefault(Function(f) f.IsHandleCreated AndAlso Not earlier.Contains(f))
+        If window Is Nothing Then press() Else OnUI(window, press)
         WaitFor(Function() Not box.Visible, "the box to close")
         Return text
     End Function
@@ -156,7 +170,7 @@ Friend Class Program
     Private Shared Sub CloseAll()
         For Each form As Form In Forms().Reverse()
             Try
-                form.Invoke(New MethodInvoker(AddressOf form.Close))
+                form.BeginInvoke(New MethodInvoker(AddressOf form.Close)).AsyncWaitHandle.WaitOne(5000)
             Catch ex As Exception
             End Try
         Next
