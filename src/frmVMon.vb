@@ -95,8 +95,7 @@ Public Class frmVMon
                 If checkVer = False Then
                     Socket.Connect(EndPoint)
                     If Socket.Connected <> True Then
-                        ' MsgBox style 48 shows the exclamation icon, and 64 the information icon.
-                        MsgBox("Modem没有响应，请检查设置！程序将会退出。", 48, "错误")
+                        MsgBox("Modem没有响应，请检查设置！程序将会退出。", MsgBoxStyle.Exclamation, "错误")
                         Socket.Close()
                         Application.Exit()
                     End If
@@ -120,13 +119,13 @@ Public Class frmVMon
                     ' An all-zero buffer means nothing was received. Leaving the loop ends this
                     ' thread.
                     If Encoding.ASCII.GetString(info, 0, 1024).Trim(vbNullChar) = "" Then
-                        MsgBox("Modem服务不存在，或者Modem正在繁忙，请稍后重试……", 48, "错误")
+                        MsgBox("Modem服务不存在，或者Modem正在繁忙，请稍后重试……", MsgBoxStyle.Exclamation, "错误")
                         Socket.Close()
                         Exit While
                     End If
 
                     If j = -1 Then
-                        MsgBox("此Modem不是使用Viking系列芯片！（或者使用了非标准的版权信息），程序将会退出。", 48, "错误")
+                        MsgBox("此Modem不是使用Viking系列芯片！（或者使用了非标准的版权信息），程序将会退出。", MsgBoxStyle.Exclamation, "错误")
                         Socket.Close()
                         Application.Exit()
                     End If
@@ -159,16 +158,16 @@ Public Class frmVMon
                             ' Login counts as successful when the reply contains "L" at any index
                             ' past 0.
                             If Encoding.ASCII.GetString(info, 0, 1024).IndexOf("L") <= 0 Then
-                                MsgBox("登陆失败！程序将会退出。", 48, "错误")
+                                MsgBox("登陆失败！程序将会退出。", MsgBoxStyle.Exclamation, "错误")
                                 Socket.Close()
                                 Application.Exit()
                             End If
                         Else
-                            MsgBox("Modem没有响应，请检查设置！程序将会退出。", 48, "错误")
+                            MsgBox("Modem没有响应，请检查设置！程序将会退出。", MsgBoxStyle.Exclamation, "错误")
                             Application.Exit()
                         End If
                     Else
-                        MsgBox("Modem没有响应，请检查设置！程序将会退出。", 48, "错误")
+                        MsgBox("Modem没有响应，请检查设置！程序将会退出。", MsgBoxStyle.Exclamation, "错误")
                         Application.Exit()
                     End If
                     checkVer = True
@@ -248,7 +247,7 @@ Public Class frmVMon
 
                 Sleep(Rate)
             Catch ex As SocketException
-                MsgBox("Modem没有响应，请点击修改设置，修改设置再重试。", 48, "错误")
+                MsgBox("Modem没有响应，请点击修改设置，修改设置再重试。", MsgBoxStyle.Exclamation, "错误")
                 Socket.Close()
                 Thread1.Abort()
             End Try
@@ -284,17 +283,17 @@ Public Class frmVMon
                     If Convert.ToInt64(IP) < 255255255255 And Convert.ToInt64(IP) > 1001 Then
                         txtIP = para
                     Else
-                        MsgBox("配置文件出错，程序将会退出。", 48, "错误")
+                        MsgBox("配置文件出错，程序将会退出。", MsgBoxStyle.Exclamation, "错误")
                         Thread1.Abort()
                         Application.Exit()
                     End If
                 Else
-                    MsgBox("配置文件出错，程序将会退出。", 48, "错误")
+                    MsgBox("配置文件出错，程序将会退出。", MsgBoxStyle.Exclamation, "错误")
                     Thread1.Abort()
                     Application.Exit()
                 End If
             Else
-                MsgBox("配置文件出错，程序将会退出。", 48, "错误")
+                MsgBox("配置文件出错，程序将会退出。", MsgBoxStyle.Exclamation, "错误")
                 Thread1.Abort()
                 Application.Exit()
             End If
@@ -304,12 +303,12 @@ Public Class frmVMon
                 para = para.Substring(para.IndexOf("Port=") + 5)
                 Port = Convert.ToInt32(para)
                 If Port > 65535 Or Port < 0 Then
-                    MsgBox("配置文件出错，程序将会退出。", 48, "错误")
+                    MsgBox("配置文件出错，程序将会退出。", MsgBoxStyle.Exclamation, "错误")
                     Thread1.Abort()
                     Application.Exit()
                 End If
             Else
-                MsgBox("配置文件出错，程序将会退出。", 48, "错误")
+                MsgBox("配置文件出错，程序将会退出。", MsgBoxStyle.Exclamation, "错误")
                 Thread1.Abort()
                 Application.Exit()
             End If
@@ -318,7 +317,7 @@ Public Class frmVMon
             If para <> "" Then
                 user = para.Substring(para.IndexOf("User=") + 5)
             Else
-                MsgBox("配置文件出错，程序将会退出。", 48, "错误")
+                MsgBox("配置文件出错，程序将会退出。", MsgBoxStyle.Exclamation, "错误")
                 Thread1.Abort()
                 Application.Exit()
             End If
@@ -328,7 +327,7 @@ Public Class frmVMon
             If para <> "" Then
                 pass = para.Substring(para.IndexOf("Pass=") + 5)
             Else
-                MsgBox("配置文件出错，程序将会退出。", 48, "错误")
+                MsgBox("配置文件出错，程序将会退出。", MsgBoxStyle.Exclamation, "错误")
                 Thread1.Abort()
                 Application.Exit()
             End If
@@ -339,19 +338,19 @@ Public Class frmVMon
                     ' The ini rate is in milliseconds and must be between 1000 and 600000,
                     ' otherwise 2000 is used.
                     If Convert.ToInt32(para) > 600000 Or Convert.ToInt32(para) < 1000 Then
-                        MsgBox("错误的延迟数值，将以默认值启动（2秒）。", 48, "错误")
+                        MsgBox("错误的延迟数值，将以默认值启动（2秒）。", MsgBoxStyle.Exclamation, "错误")
                         Rate = 2000
                     Else
                         Rate = Convert.ToInt32(para)
                     End If
 
                 Else
-                    MsgBox("错误的延迟数值，将以默认值启动（2秒）。", 48, "错误")
+                    MsgBox("错误的延迟数值，将以默认值启动（2秒）。", MsgBoxStyle.Exclamation, "错误")
                     Rate = 2000
                 End If
 
             Else
-                MsgBox("错误的延迟数值，将以默认值启动（2秒）。", 48, "错误")
+                MsgBox("错误的延迟数值，将以默认值启动（2秒）。", MsgBoxStyle.Exclamation, "错误")
                 Rate = 2000
             End If
             ' Rate / 1000 is a Double and Convert.ToInt32 rounds half to even, so 2500 becomes 2.
@@ -362,7 +361,7 @@ Public Class frmVMon
             Count = Convert.ToInt32(600000 / (Rate + 2000))
 
         Catch ex As FileNotFoundException
-            MsgBox("欢迎使用VMon监控程序，这次是你第一次启动，请输入你Modem的信息！", 64, "VMon监控程序")
+            MsgBox("欢迎使用VMon监控程序，这次是你第一次启动，请输入你Modem的信息！", MsgBoxStyle.Information, "VMon监控程序")
             If inputDetail() Then
                 writeIni()
             Else
@@ -370,11 +369,11 @@ Public Class frmVMon
                 Thread1.Abort()
             End If
         Catch ex As IOException
-            MsgBox("配置文件已被其它软件打开，请关闭其他程序再试！", 48, "错误")
+            MsgBox("配置文件已被其它软件打开，请关闭其他程序再试！", MsgBoxStyle.Exclamation, "错误")
             Thread1.Abort()
             Application.Exit()
         Catch ex As Exception
-            MsgBox("配置文件出错，请删除配置文件再启动，程序将会退出。", 48, "错误")
+            MsgBox("配置文件出错，请删除配置文件再启动，程序将会退出。", MsgBoxStyle.Exclamation, "错误")
             Thread1.Abort()
             Application.Exit()
         Finally
@@ -402,17 +401,17 @@ Public Class frmVMon
                 If Convert.ToInt64(IP) < 255255255255 And Convert.ToInt64(IP) > 1001 Then
                 Else
                     txtIP = ""
-                    MsgBox("IP地址输入错误，请重新设置。", 48, "错误")
+                    MsgBox("IP地址输入错误，请重新设置。", MsgBoxStyle.Exclamation, "错误")
                     Return False
                 End If
             Else
                 txtIP = ""
-                MsgBox("IP地址输入错误，请重新设置。", 48, "错误")
+                MsgBox("IP地址输入错误，请重新设置。", MsgBoxStyle.Exclamation, "错误")
                 Return False
             End If
         Else
             txtIP = ""
-            MsgBox("IP地址未输入，请重新设置。", 48, "错误")
+            MsgBox("IP地址未输入，请重新设置。", MsgBoxStyle.Exclamation, "错误")
             Return False
         End If
 
@@ -425,16 +424,16 @@ Public Class frmVMon
                     Port = Convert.ToInt32(strPort)
                 Else
                     Port = 0
-                    MsgBox("Telnet端口输入错误，请重新设置。", 48, "错误")
+                    MsgBox("Telnet端口输入错误，请重新设置。", MsgBoxStyle.Exclamation, "错误")
                     Return False
                 End If
             Else
                 Port = 0
-                MsgBox("Telnet端口输入错误，请重新设置。", 48, "错误")
+                MsgBox("Telnet端口输入错误，请重新设置。", MsgBoxStyle.Exclamation, "错误")
                 Return False
             End If
         Else
-            MsgBox("Telnet端口未输入，请重新设置。", 48, "错误")
+            MsgBox("Telnet端口未输入，请重新设置。", MsgBoxStyle.Exclamation, "错误")
             Return False
         End If
 
@@ -443,7 +442,7 @@ Public Class frmVMon
 
         If user.Trim() = "" Then
             user = ""
-            MsgBox("Modem登陆用户名未输入，请重新设置。", 48, "错误")
+            MsgBox("Modem登陆用户名未输入，请重新设置。", MsgBoxStyle.Exclamation, "错误")
             Return False
         End If
 
@@ -452,7 +451,7 @@ Public Class frmVMon
 
         If pass.Trim() = "" Then
             pass = ""
-            MsgBox("Modem登陆密码未输入，请重新设置。", 48, "错误")
+            MsgBox("Modem登陆密码未输入，请重新设置。", MsgBoxStyle.Exclamation, "错误")
             Return False
         End If
 
@@ -489,7 +488,7 @@ Public Class frmVMon
             ini.WriteLine("Rate=" & Rate)
             ini.Close()
         Catch ex As Exception
-            MsgBox("配置文件写入失败，请重新启动程序。", 48, "错误")
+            MsgBox("配置文件写入失败，请重新启动程序。", MsgBoxStyle.Exclamation, "错误")
         End Try
 
         ' Writing settings also stops monitoring. The restart in lblModify_Click picks up the new
@@ -535,7 +534,7 @@ Public Class frmVMon
             "本软件适用于监控Viking系列芯片ADSL Modem在路由模式下的信息。" + Chr(13) + Chr(13) + _
             "提供接收、发送的流量信息，活动的连接数和Modem处理负载信息。" + Chr(13) + Chr(13) + _
             "软件制作：Ixmedor " + Chr(13) + Chr(13) + _
-            "版权所有，演示社区 - 示例网站", 64, _
+            "版权所有，演示社区 - 示例网站", MsgBoxStyle.Information, _
             "关于VMon监控程序")
     End Sub
 
@@ -543,12 +542,12 @@ Public Class frmVMon
         Thread1.Abort()
         If inputDetail() Then
             writeIni()
-            MsgBox("程序将重新启动以应用新的设置！", 64, "提示")
+            MsgBox("程序将重新启动以应用新的设置！", MsgBoxStyle.Information, "提示")
             ' The executable is looked up relative to the working directory, the same as vmon.ini.
             If File.Exists("VMon.exe") Then
                 Shell("VMon.exe")
             Else
-                MsgBox("程序重启失败，请手动启动VMon以应用新设置！", 48, "错误")
+                MsgBox("程序重启失败，请手动启动VMon以应用新设置！", MsgBoxStyle.Exclamation, "错误")
             End If
 
 
