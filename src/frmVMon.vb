@@ -265,7 +265,6 @@ Public Class frmVMon
         If Thread1.ThreadState <> ThreadState.Unstarted Then Return
         Dim para As String
         Dim IP As String
-        Dim checkIP As Boolean = False
         Dim iniFile As StreamReader = Nothing
         Try
             ' The path is relative, so the file is looked up in the current working directory.
@@ -512,7 +511,7 @@ Public Class frmVMon
 
     Private Sub tckReflash_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tckReflash.Scroll
         lblRate.Text = tckReflash.Value.ToString() + "秒"
-        Rate = Convert.ToInt32(tckReflash.Value * 1000)
+        Rate = tckReflash.Value * 1000
         ' Each pass sleeps Rate plus two fixed 1000 ms waits for the NAT and ATM replies, so Count
         ' is the number of passes in about 600000 ms (10 minutes). Rate 2000 gives 150, matching
         ' the default; Rate 60000 gives 9.68, which rounds to 10.
