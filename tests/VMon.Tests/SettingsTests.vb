@@ -41,6 +41,8 @@ Public Class SettingsTests
         ' A rate out of range falls back to 2 seconds; a bad IP line ends the program.
         Using vmon As New Program("[Setting]", "IP=127.0.0.1", "Port=" & Program.ClosedPort(), "User=admin", "Pass=secret", "Rate=999")
             Assert.Equal("错误的延迟数值，将以默认值启动（2秒）。", vmon.Answer())
+            ' The monitor thread starts, and shows its box, only once Load has set the label.
+            Assert.Equal("Modem没有响应，请点击修改设置，修改设置再重试。", vmon.Answer())
             Assert.Equal("2秒", vmon.Window().lblRate.Text)
         End Using
         Using vmon As New Program("[Setting]", "IP=abc", "Port=23", "User=admin", "Pass=secret", "Rate=2000")
